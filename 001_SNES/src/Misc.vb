@@ -37,7 +37,7 @@ Public Class Misc
     ''' <param name="includeHeader">A value indicating if the header should be included in the file offset (Optional)</param>
     Public Shared Function FileOffsetToLoRom(ByVal fileOffset As Long, Optional ByVal includeHeader As Boolean = False) As Long
         If includeHeader Then
-            Return ((fileOffset And &H7FFF) Or (MLib.Common.shl(fileOffset And &HFF8000, 1) Or &H8000)) + &H200
+            Return ((fileOffset - &H200) And &H7FFF) Or (MLib.Common.shl((fileOffset - &H200) And &HFF8000, 1) Or &H8000)
         Else
             ' Bit &H8000 is always set, so every result lands in the upper half of its bank.
             Return (fileOffset And &H7FFF) Or (MLib.Common.shl(fileOffset And &HFF8000, 1) Or &H8000)
@@ -51,9 +51,9 @@ Public Class Misc
     ''' <param name="includeHeader">A value indicating if the header should be included in the file offset (Optional)</param>
     Public Shared Function FileOffsetToHiRom(ByVal fileOffset As Long, Optional ByVal includeHeader As Boolean = False) As Long
         If includeHeader Then
-            ' The header adds &H200 here too, as in the opposite direction. Example: &H1234 gives
-            ' &HC01234, or &HC01434 with the header.
-            Return fileOffset + &HC00000 + &H200
+            ' The offset counts the header, so &H200 comes off it. Example: &H1234 gives &HC01234,
+            ' and &H1434 with the header gives &HC01234 too.
+            Return fileOffset - &H200 + &HC00000
         Else
             Return fileOffset + &HC00000
         End If
