@@ -17,7 +17,8 @@ Public Class Cart
     ''' </summary>
     Private Sub checkLoHiRom()
         Dim offset As Integer
-        Dim b1, b2, b3, b4 As Byte
+        ' Integer, not Byte: a read past the end gives -1, which matches no layout.
+        Dim b1, b2, b3, b4 As Integer
         ' offset stays 0 unless a header is assumed, which shifts both reads by SZ_HEADER.
         If p_hasHeader Then _
             offset = SZ_HEADER Else _
