@@ -84,13 +84,15 @@ Public Class Cart
             Throw New Exception("An error occurred while trying to load the file.", ex)
         End Try
 
-        If fData.Length < &HFFFF Then _
-            Throw New Exception("Invalid file size.")
+        Try
+            If fData.Length < &HFFFF Then _
+                Throw New Exception("Invalid file size.")
 
-        readProperties()
-
-        ' All properties are read up front, so the stream can be closed here.
-        fData.Close()
+            readProperties()
+        Finally
+            ' All properties are read up front, so the stream can be closed here, and on a failure too.
+            fData.Close()
+        End Try
     End Sub
 
     ''' <summary>
