@@ -20,9 +20,7 @@ Public Class Cart
         ' Integer, not Byte: a read past the end gives -1, which matches no layout.
         Dim b1, b2, b3, b4 As Integer
         ' offset stays 0 unless a header is assumed, which shifts both reads by SZ_HEADER.
-        If p_hasHeader Then _
-            offset = SZ_HEADER Else _
-            b3 = 0
+        If p_hasHeader Then offset = SZ_HEADER
 
         fData.Seek(OFS_CHECKSUM_LOROM + offset, IO.SeekOrigin.Begin)
         b1 = fData.ReadByte
