@@ -61,16 +61,14 @@ namespace MLib
 		
 		public static bool ValidateKeyPress(char KeyPress, vkpModes vkpMode = vkpModes.ReadOnlyBox)
 		{
-			bool functionReturnValue = false;
 			switch (vkpMode)
 			{
 				case vkpModes.ReadOnlyBox:
 					
-					functionReturnValue = true;
-					break;
+					return true;
 					
 			}
-			return functionReturnValue;
+			return false;
 		}
 		
 		
